@@ -12,8 +12,22 @@
  *        title <text>
  *        node <name> <node type> <IP address> <local number>
  *        machine <name> <driver DLL name>          (a machine of the node above it)
- * Strings are UTF-8 (Mono's "Ansi") where the declaration names no CharSet.
+ *    A driver DLL's PLC handle is its place among the project's distinct driver names, from 1.
+ *  - a text file per driver DLL, <dir>/drivers/<driver DLL name>.txt, one entry a line:
+ *        connect <extension file ID> <model> <tag file ID>   (its connect point)
+ *        machines <lowest> <highest>                         (numbered machines; absent: none)
+ *        types <app kind> <device type> ...                  (device types for an app kind)
+ *        members <device type> <member> ...                  (struct members of a device type)
+ *  - extension images <dir>/ext_<ID>.bin and tag images <dir>/tag_<ID>.bin, handed back behind
+ *    a 32-byte header: system ID (the ID), two CRCs (not computed, 0), size with the header, 16
+ *    reserved bytes.
+ * A device address is [<machine number>#]<device name><address>[.<member>]: the device name is
+ * letters, the address digits, the member what follows the dot (for example "1#T0005.ACC"). Its
+ * fair form has the device name in capitals and the numbers without leading zeros ("1#T5.ACC").
+ * Strings are UTF-8 (Mono's "Ansi") where the declaration names no CharSet, UTF-16 where it names
+ * CharSet.Unicode.
  */
+#include <ctype.h>
 #include <dirent.h>
 #include <stdint.h>
 #include <stdio.h>
@@ -49,8 +63,9 @@ typedef struct {
 } Node;
 typedef struct {
 	char path[522], title[512];
-	int node_count;
+	int node_count, driver_count;
 	Node nodes[MAX_NODES];
+	const char *drivers[MAX_NODES * MAX_MACHINES];
 } Project;
 
 static Project project;
@@ -216,6 +231,14 @@ static int load_project(const char *path)
 	if (bad)
 		return EASY_ERR_PROJECT;
 	project = next;
+	for (a = 0; (int)a < project.node_count; a++)
+		for (b = 0; (int)b < project.nodes[a].machine_count; b++) {
+			const char *dll = project.nodes[a].machines[b].dll;
+			for (c = 0; (int)c < project.driver_count && strcmp(project.drivers[c], dll) != 0; c++)
+				;
+			if ((int)c == project.driver_count)
+				project.drivers[project.driver_count++] = dll;
+		}
 	return EASY_OK;
 }
 
@@ -411,4 +434,311 @@ EXPORT int EasyFileRenameInCfCard(const char *node, const char *folder, const ch
 		return EASY_ERR_EMPTY_NAME;
 	card_path(to, sizeof to, node, folder, rename_to);
 	return rename(from, to) != 0 ? EASY_ERR_NOT_FOUND : EASY_OK;
+}
+
+/* ---- the project's nodes and machines, PLC handles and device addresses ---- */
+
+typedef struct {
+	char path[522], title[512];
+	uint8_t major, minor, provisional;
+	uint32_t compile_time, build_number, node_count, global_const_count;
+} NPXInformation;
+typedef struct {
+	uint32_t ip;
+	uint16_t local;
+	uint8_t type;
+	char name[NAME_SIZE];
+	int machine_count;
+} NodeInformation;
+typedef struct { int ext_file_id; uint16_t model; uint8_t called_by, dummy; int tag_file_id; } ConnectPoint;
+
+static int compatibility_version;
+
+EXPORT int NPX_GetNPXInfo(NPXInformation *info)
+{
+	struct stat st;
+	memset(info, 0, sizeof *info);
+	snprintf(info->path, sizeof info->path, "%s", project.path);
+	snprintf(info->title, sizeof info->title, "%s", project.title);
+	if (stat(project.path, &st) == 0)
+		info->compile_time = (uint32_t)st.st_mtime;
+	info->node_count = project.node_count;
+	return EASY_OK;
+}
+
+EXPORT int EasySetAPICompatibilityVersion(int version)
+{
+	compatibility_version = version;
+	return EASY_OK;
+}
+
+EXPORT int NPX_GetNodeInfoFromIndex(unsigned index, int max, NodeInformation *info, int *got)
+{
+	for (*got = 0; *got < max && (int)index + *got < project.node_count; ++*got) {
+		const Node *node = &project.nodes[index + *got];
+		NodeInformation *out = &info[*got];
+		memset(out, 0, sizeof *out);
+		out->ip = node->ip;
+		out->local = (uint16_t)node->local;
+		out->type = (uint8_t)node->type;
+		memcpy(out->name, node->name, NAME_SIZE);
+		out->machine_count = node->machine_count;
+	}
+	return EASY_OK;
+}
+
+static const Node *find_node(const char *name, size_t len)
+{
+	int i;
+	for (i = 0; i < project.node_count; i++)
+		if (strlen(project.nodes[i].name) == len && strncmp(project.nodes[i].name, name, len) == 0)
+			return &project.nodes[i];
+	return NULL;
+}
+
+EXPORT int NPX_GetMachineInfoFromIndex(const char *node_name, unsigned index, int max, Machine *info, int *got)
+{
+	const Node *node = find_node(node_name, strlen(node_name));
+	*got = 0;
+	if (node == NULL)
+		return EASY_ERR_NOT_FOUND;
+	for (; *got < max && (int)index + *got < node->machine_count; ++*got)
+		info[*got] = node->machines[index + *got];
+	return EASY_OK;
+}
+
+static unsigned handle_of(const char *dll)
+{
+	int i;
+	for (i = 0; i < project.driver_count; i++)
+		if (strcmp(project.drivers[i], dll) == 0)
+			return i + 1;
+	return 0;
+}
+
+/* UTF-16 strings of the CharSet.Unicode calls: device names and addresses are ASCII. */
+static void narrow(char *out, size_t size, const uint16_t *w)
+{
+	size_t i;
+	for (i = 0; w && w[i] && i + 1 < size; i++)
+		out[i] = w[i] < 128 ? (char)w[i] : '?';
+	out[i] = '\0';
+}
+
+static void widen(uint16_t *out, size_t size, const char *s)
+{
+	size_t i;
+	for (i = 0; s[i] && i + 1 < size; i++)
+		out[i] = (unsigned char)s[i];
+	out[i] = 0;
+}
+
+EXPORT unsigned DllNameToPLCHandleExW(const uint16_t *dll)
+{
+	char name[NAME_SIZE];
+	narrow(name, sizeof name, dll);
+	return handle_of(name);
+}
+
+/* Finds the line "<key> <first>" of the handle's driver file and gives what follows. */
+static int driver_entry(unsigned handle, const char *key, const char *first, char *rest, size_t size)
+{
+	char path[4096], line[1024], word[NAME_SIZE], arg[NAME_SIZE];
+	int n, found = 0;
+	FILE *f;
+	if (handle == 0 || (int)handle > project.driver_count)
+		return 0;
+	snprintf(path, sizeof path, "%s/drivers/%s.txt", root(), project.drivers[handle - 1]);
+	if ((f = fopen(path, "r")) == NULL)
+		return 0;
+	while (!found && fgets(line, sizeof line, f)) {
+		line[strcspn(line, "\r\n")] = '\0';
+		arg[0] = '\0';
+		if (sscanf(line, "%65s %65s %n", word, arg, &n) >= 1 && strcmp(word, key) == 0 && (first == NULL || strcmp(arg, first) == 0)) {
+			snprintf(rest, size, "%s", first ? line + n : line + strlen(word));
+			found = 1;
+		}
+	}
+	fclose(f);
+	return found;
+}
+
+EXPORT unsigned EasyGetPLCHandle(const char *node_and_machine, unsigned *handle, ConnectPoint *point)
+{
+	const char *dot = strchr(node_and_machine, '.');
+	const Node *node = dot ? find_node(node_and_machine, dot - node_and_machine) : NULL;
+	char rest[256];
+	int i;
+	for (i = 0; node && i < node->machine_count; i++)
+		if (strcmp(node->machines[i].name, dot + 1) == 0) {
+			unsigned model = 0;
+			*handle = handle_of(node->machines[i].dll);
+			memset(point, 0, sizeof *point);
+			if (driver_entry(*handle, "connect", NULL, rest, sizeof rest))
+				sscanf(rest, "%d %u %d", &point->ext_file_id, &model, &point->tag_file_id);
+			point->model = (uint16_t)model;
+			return EASY_OK;
+		}
+	return EASY_ERR_NOT_FOUND;
+}
+
+EXPORT int PS4_IsMachineMode(unsigned handle, ConnectPoint *point, int *min, int *max)
+{
+	char rest[256];
+	return driver_entry(handle, "machines", NULL, rest, sizeof rest) && sscanf(rest, "%d %d", min, max) == 2;
+}
+
+/* The driver file's words after "<key> <first>", each followed by a tab. */
+static unsigned tab_list(unsigned handle, const char *key, const char *first, uint16_t *out)
+{
+	char rest[1024], list[769] = "", *word;
+	if (!driver_entry(handle, key, first, rest, sizeof rest))
+		return EASY_ERR_NOT_FOUND;
+	for (word = strtok(rest, " \t"); word; word = strtok(NULL, " \t"))
+		snprintf(list + strlen(list), sizeof list - strlen(list), "%s\t", word);
+	widen(out, sizeof list, list);
+	return EASY_OK;
+}
+
+EXPORT unsigned GetDeviceTypesW(unsigned handle, ConnectPoint *point, unsigned short app_kind, uint16_t *types)
+{
+	char kind[8];
+	types[0] = 0;
+	snprintf(kind, sizeof kind, "%u", app_kind);
+	return tab_list(handle, "types", kind, types);
+}
+
+EXPORT unsigned GetStructMemberNamesW(unsigned handle, const uint16_t *device_type, uint16_t *members, unsigned short app_kind)
+{
+	char type[NAME_SIZE];
+	members[0] = 0;
+	narrow(type, sizeof type, device_type);
+	return tab_list(handle, "members", type, members);
+}
+
+typedef struct { char machine[16], name[64], address[64], member[128]; } Address;
+
+/* Splits by the rule at the top; 0 where the text breaks it. */
+static int split(const char *text, Address *a)
+{
+	const char *p = text, *hash = strchr(text, '#');
+	size_t n;
+	memset(a, 0, sizeof *a);
+	if (hash) {
+		for (n = 0; p + n < hash; n++)
+			if (!isdigit((unsigned char)p[n]) || n + 1 >= sizeof a->machine)
+				return 0;
+		memcpy(a->machine, p, n);
+		p = hash + 1;
+	}
+	for (n = 0; isalpha((unsigned char)p[n]) && n + 1 < sizeof a->name; n++)
+		a->name[n] = p[n];
+	p += n;
+	for (n = 0; isdigit((unsigned char)p[n]) && n + 1 < sizeof a->address; n++)
+		a->address[n] = p[n];
+	p += n;
+	if (*p == '.')
+		snprintf(a->member, sizeof a->member, "%s", p + 1);
+	return a->name[0] && a->address[0] && (*p == '\0' || (*p == '.' && p[1]));
+}
+
+static const char *trim_zeros(const char *digits)
+{
+	while (digits[0] == '0' && digits[1] != '\0')
+		digits++;
+	return digits;
+}
+
+static void merge(char *out, size_t size, const char *machine, const char *name, const char *address, const char *member)
+{
+	snprintf(out, size, "%s%s%s%s%s%s", machine, machine[0] ? "#" : "", name, address, member[0] ? "." : "", member);
+}
+
+EXPORT unsigned PS4_SplitDevAddrW(unsigned handle, ConnectPoint *point, unsigned short app_kind, const uint16_t *device,
+	uint16_t *name, uint16_t *address, uint16_t *machine, uint16_t *member)
+{
+	char text[257];
+	Address a;
+	if (handle == 0 || (int)handle > project.driver_count)
+		return EASY_ERR_NOT_FOUND;
+	narrow(text, sizeof text, device);
+	if (!split(text, &a))
+		return EASY_ERR_PARAMETER;
+	widen(name, 257, a.name);
+	widen(address, 257, a.address);
+	widen(machine, 257, a.machine);
+	widen(member, 257, a.member);
+	return EASY_OK;
+}
+
+EXPORT unsigned PS4_MergeDevAddrW(unsigned handle, ConnectPoint *point, unsigned short app_kind, uint16_t *device,
+	const uint16_t *name, const uint16_t *address, const uint16_t *machine, const uint16_t *member)
+{
+	char parts[4][257], text[257 * 4];
+	Address a;
+	if (handle == 0 || (int)handle > project.driver_count)
+		return EASY_ERR_NOT_FOUND;
+	narrow(parts[0], 257, machine);
+	narrow(parts[1], 257, name);
+	narrow(parts[2], 257, address);
+	narrow(parts[3], 257, member);
+	merge(text, sizeof text, parts[0], parts[1], parts[2], parts[3]);
+	if (strlen(text) > 256 || !split(text, &a))
+		return EASY_ERR_PARAMETER;
+	widen(device, 257, text);
+	return EASY_OK;
+}
+
+EXPORT int FairDeviceStringExW(unsigned handle, ConnectPoint *point, unsigned short app_kind, const uint16_t *device, uint16_t *fair)
+{
+	char text[257];
+	Address a;
+	size_t i;
+	narrow(text, sizeof text, device);
+	if (handle == 0 || (int)handle > project.driver_count || !split(text, &a))
+		return 0;
+	for (i = 0; a.name[i]; i++)
+		a.name[i] = toupper((unsigned char)a.name[i]);
+	merge(text, sizeof text, trim_zeros(a.machine), a.name, trim_zeros(a.address), a.member);
+	widen(fair, 257, text);
+	return 1;
+}
+
+/* ---- extension and tag images ---- */
+
+static int file_image(const char *kind, int id, void **image, void **keep)
+{
+	char path[4096];
+	struct stat st;
+	uint32_t *header;
+	FILE *f;
+	*image = NULL;
+	snprintf(path, sizeof path, "%s/%s_%d.bin", root(), kind, id);
+	if (stat(path, &st) != 0 || (f = fopen(path, "rb")) == NULL)
+		return EASY_ERR_NOT_FOUND;
+	free(*keep);
+	/* room behind the payload for the pointer field that ExtFileImage reads past the header */
+	*keep = header = calloc(1, 32 + st.st_size + sizeof(void *));
+	header[0] = (uint32_t)id;
+	header[3] = (uint32_t)(32 + st.st_size);
+	if (fread((char *)header + 32, 1, st.st_size, f) != (size_t)st.st_size) {
+		fclose(f);
+		return EASY_ERR_NOT_FOUND;
+	}
+	fclose(f);
+	*image = header;
+	return EASY_OK;
+}
+
+/* Each image stays the stand-in's until the next call for the same kind. */
+EXPORT int GetConnectDriverExtFileImage(unsigned char called_by, int id, void **image)
+{
+	static void *keep;
+	return file_image("ext", id, image, &keep);
+}
+
+EXPORT int TAG_GetTagFileImage(unsigned char called_by, int id, void **image)
+{
+	static void *keep;
+	return file_image("tag", id, image, &keep);
 }

@@ -422,9 +422,7 @@ namespace EasyCalcDialog.UnManaged
 			// cfgdataとaucRsv(32バイト)を省く
 			uint LoopCount = ((uint)result.m_CfgHeader.ul_FileSize) - 32;	// 拡張情報ヘッダ32bytesを省く
 			btExtFileImage = new byte[LoopCount];
-			// The pointer is moved through an int, so this address arithmetic only works when the
-			// address fits in 32 bits.
-			Marshal.Copy( (IntPtr)(uint)((int)pExtFileImage+32), btExtFileImage, 0, (int)LoopCount );
+			Marshal.Copy( IntPtr.Add( pExtFileImage, 32 ), btExtFileImage, 0, (int)LoopCount );
 			return 0 ;
 		}
 
@@ -447,7 +445,7 @@ namespace EasyCalcDialog.UnManaged
 			// cfgdataとaucRsv(32バイト)を省く
 			uint LoopCount = ((uint)result.m_CfgHeader.ul_FileSize) - 32;
 			btExtFileImage = new byte[LoopCount];
-			Marshal.Copy( (IntPtr)(uint)((int)pExtFileImage+32), btExtFileImage, 0, (int)LoopCount );
+			Marshal.Copy( IntPtr.Add( pExtFileImage, 32 ), btExtFileImage, 0, (int)LoopCount );
 			return ret ;
 		}
 	}
