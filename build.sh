@@ -3,6 +3,7 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build HmiTools.sln
-runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-# -noshadow: the tests load the native stand-ins from beside their own assemblies.
-xvfb-run -a mono "$runner" tests/CsTests/bin/Debug/net48/CsTests.dll tests/VbTests/bin/Debug/net48/VbTests.dll -noshadow
+# The console runner that the build copies beside the C# tests; -noshadow: the tests load the
+# native stand-ins and PLCTransTool's data from beside their own assemblies.
+xvfb-run -a mono tests/CsTests/bin/Debug/net48/xunit.console.exe \
+    tests/CsTests/bin/Debug/net48/CsTests.dll tests/VbTests/bin/Debug/net48/VbTests.dll -noshadow

@@ -682,7 +682,7 @@ namespace PLCTransTool
 
         private void ShowVersion()
         {
-            this.ShowInformationMessage(Resources.MSG_VersionInfo);
+            this.ShowInformationMessage(string.Format(Resources.MSG_VersionInfo, new XmlVersionInfo().GetVersionString()));
         }
         private void ShowInformationMessage(string msg)
         {

@@ -1,4 +1,6 @@
 using System;
+using System.Runtime.ExceptionServices;
+using System.Threading;
 using System.Windows.Forms;
 using PLCTransTool.Properties;
 
@@ -24,6 +26,12 @@ namespace PLCTransTool
 
             Application.EnableVisualStyles();
             Application.SetCompatibleTextRenderingDefault(false);
+            // Mono hands an exception of a form's event (its Load among them) to ThreadException
+            // rather than out of Application.Run: it is thrown on, so the catches below report it.
+            Application.ThreadException += delegate(object sender, ThreadExceptionEventArgs e)
+            {
+                ExceptionDispatchInfo.Capture(e.Exception).Throw();
+            };
             try
             {
                 Application.Run(new MainForm());

@@ -149,7 +149,7 @@ namespace PLCTransTool.Properties {
 		}
 		
 		/// <summary>
-		///   バージョン情報ファイルの読み込みに失敗しました。ツールは起動できません に類似しているローカライズされた文字列を検索します。
+		///   バージョン {0} に類似しているローカライズされた文字列を検索します。
 		/// </summary>
 		internal static string MSG_VersionInfo {
 			get {
@@ -253,6 +253,42 @@ namespace PLCTransTool.Properties {
 		internal static string MSG_FatalError {
 			get {
 				return ResourceManager.GetString("MSG_FatalError", resourceCulture);
+			}
+		}
+		
+		/// <summary>
+		///   安川電機 に類似しているローカライズされた文字列を検索します。
+		/// </summary>
+		internal static string RESSTR_ExecMode_MakerName_Yasukawa {
+			get {
+				return ResourceManager.GetString("RESSTR_ExecMode_MakerName_Yasukawa", resourceCulture);
+			}
+		}
+		
+		/// <summary>
+		///   MP2000シリーズ に類似しているローカライズされた文字列を検索します。
+		/// </summary>
+		internal static string RESSTR_ExecMode_ModelName_MP2000 {
+			get {
+				return ResourceManager.GetString("RESSTR_ExecMode_ModelName_MP2000", resourceCulture);
+			}
+		}
+		
+		/// <summary>
+		///   東芝 に類似しているローカライズされた文字列を検索します。
+		/// </summary>
+		internal static string RESSTR_ExecMode_MakerName_Toshiba {
+			get {
+				return ResourceManager.GetString("RESSTR_ExecMode_MakerName_Toshiba", resourceCulture);
+			}
+		}
+		
+		/// <summary>
+		///   TC200 に類似しているローカライズされた文字列を検索します。
+		/// </summary>
+		internal static string RESSTR_ExecMode_ModelName_TC {
+			get {
+				return ResourceManager.GetString("RESSTR_ExecMode_ModelName_TC", resourceCulture);
 			}
 		}
 	}
