@@ -198,36 +198,37 @@ namespace ProEasyDotNet
             return (dst);
         }
 
-        /// <summary>The plain, D, M or DM form of the typed write: M where a server handle is given.</summary>
+        delegate int TypedWrite<T>(string sNodeName, string sDeviceName, T pData, System.Int16 wCount);
+        delegate int TypedWriteM<T>(IntPtr hProServer, string sNodeName, string sDeviceName, T pData, System.Int16 wCount);
+
+        /// <summary>The plain, D, M or DM form of a typed write: M where a server handle is given.</summary>
+        static int WriteForm<T>(IntPtr hProServer, bool bDirect, string sNodeName, string sDeviceName, T pData, System.Int16 wCount,
+            TypedWrite<T> plain, TypedWrite<T> direct, TypedWriteM<T> onServer, TypedWriteM<T> directOnServer)
+        {
+            if (hProServer != COMMON_HANDLE_NO)
+            {
+                return ((bDirect ? directOnServer : onServer)(hProServer, sNodeName, sDeviceName, pData, wCount));
+            }
+            return ((bDirect ? direct : plain)(sNodeName, sDeviceName, pData, wCount));
+        }
+
+        /// <summary>Turns the data into the typed write of its kind.</summary>
         static int WriteVariant(IntPtr hProServer, bool bDirect, string sNodeName, string sDeviceName, object pData, System.Int16 wCount, eD_KIND eKind)
         {
-            bool bM = (hProServer != COMMON_HANDLE_NO);
             switch (eKind)
             {
                 case eD_KIND.D_BIT:
-                    short[] pwBit = ToArray<short>(pData, wCount);
-                    return (bM ? (bDirect ? WriteDeviceBitDM(hProServer, sNodeName, sDeviceName, pwBit, wCount) : WriteDeviceBitM(hProServer, sNodeName, sDeviceName, pwBit, wCount))
-                               : (bDirect ? WriteDeviceBitD(sNodeName, sDeviceName, pwBit, wCount) : WriteDeviceBit(sNodeName, sDeviceName, pwBit, wCount)));
+                    return (WriteForm(hProServer, bDirect, sNodeName, sDeviceName, ToArray<short>(pData, wCount), wCount, WriteDeviceBit, WriteDeviceBitD, WriteDeviceBitM, WriteDeviceBitDM));
                 case eD_KIND.D_INT16:
-                    short[] pwData = ToArray<short>(pData, wCount);
-                    return (bM ? (bDirect ? WriteDevice16DM(hProServer, sNodeName, sDeviceName, pwData, wCount) : WriteDevice16M(hProServer, sNodeName, sDeviceName, pwData, wCount))
-                               : (bDirect ? WriteDevice16D(sNodeName, sDeviceName, pwData, wCount) : WriteDevice16(sNodeName, sDeviceName, pwData, wCount)));
+                    return (WriteForm(hProServer, bDirect, sNodeName, sDeviceName, ToArray<short>(pData, wCount), wCount, WriteDevice16, WriteDevice16D, WriteDevice16M, WriteDevice16DM));
                 case eD_KIND.D_INT32:
-                    int[] pdwData = ToArray<int>(pData, wCount);
-                    return (bM ? (bDirect ? WriteDevice32DM(hProServer, sNodeName, sDeviceName, pdwData, wCount) : WriteDevice32M(hProServer, sNodeName, sDeviceName, pdwData, wCount))
-                               : (bDirect ? WriteDevice32D(sNodeName, sDeviceName, pdwData, wCount) : WriteDevice32(sNodeName, sDeviceName, pdwData, wCount)));
+                    return (WriteForm(hProServer, bDirect, sNodeName, sDeviceName, ToArray<int>(pData, wCount), wCount, WriteDevice32, WriteDevice32D, WriteDevice32M, WriteDevice32DM));
                 case eD_KIND.D_FLOAT:
-                    float[] pfData = ToArray<float>(pData, wCount);
-                    return (bM ? (bDirect ? WriteDeviceFloatDM(hProServer, sNodeName, sDeviceName, pfData, wCount) : WriteDeviceFloatM(hProServer, sNodeName, sDeviceName, pfData, wCount))
-                               : (bDirect ? WriteDeviceFloatD(sNodeName, sDeviceName, pfData, wCount) : WriteDeviceFloat(sNodeName, sDeviceName, pfData, wCount)));
+                    return (WriteForm(hProServer, bDirect, sNodeName, sDeviceName, ToArray<float>(pData, wCount), wCount, WriteDeviceFloat, WriteDeviceFloatD, WriteDeviceFloatM, WriteDeviceFloatDM));
                 case eD_KIND.D_DOUBLE:
-                    double[] pdData = ToArray<double>(pData, wCount);
-                    return (bM ? (bDirect ? WriteDeviceDoubleDM(hProServer, sNodeName, sDeviceName, pdData, wCount) : WriteDeviceDoubleM(hProServer, sNodeName, sDeviceName, pdData, wCount))
-                               : (bDirect ? WriteDeviceDoubleD(sNodeName, sDeviceName, pdData, wCount) : WriteDeviceDouble(sNodeName, sDeviceName, pdData, wCount)));
+                    return (WriteForm(hProServer, bDirect, sNodeName, sDeviceName, ToArray<double>(pData, wCount), wCount, WriteDeviceDouble, WriteDeviceDoubleD, WriteDeviceDoubleM, WriteDeviceDoubleDM));
                 default:
-                    string sData = Convert.ToString(pData);
-                    return (bM ? (bDirect ? WriteDeviceStrDM(hProServer, sNodeName, sDeviceName, sData, wCount) : WriteDeviceStrM(hProServer, sNodeName, sDeviceName, sData, wCount))
-                               : (bDirect ? WriteDeviceStrD(sNodeName, sDeviceName, sData, wCount) : WriteDeviceStr(sNodeName, sDeviceName, sData, wCount)));
+                    return (WriteForm(hProServer, bDirect, sNodeName, sDeviceName, Convert.ToString(pData), wCount, WriteDeviceStr, WriteDeviceStrD, WriteDeviceStrM, WriteDeviceStrDM));
             }
         }
         #endregion
