@@ -196,6 +196,20 @@ EXPORT int EasyLoadErrorMessageEx(int code, char *buf, int size)
 EXPORT int CancelQueuingAccess(void) { return EASY_OK; }
 EXPORT int CancelQueuingAccessM(void *server) { return EASY_OK; }
 
+static unsigned handle_of(const char *dll)
+{
+	int i;
+	for (i = 0; i < project.driver_count; i++)
+		if (strcmp(project.drivers[i], dll) == 0)
+			return i + 1;
+	return 0;
+}
+
+static int valid_handle(unsigned handle)
+{
+	return handle != 0 && (int)handle <= project.driver_count;
+}
+
 static int load_project(const char *path)
 {
 	static Project next;
@@ -234,9 +248,7 @@ static int load_project(const char *path)
 	for (a = 0; (int)a < project.node_count; a++)
 		for (b = 0; (int)b < project.nodes[a].machine_count; b++) {
 			const char *dll = project.nodes[a].machines[b].dll;
-			for (c = 0; (int)c < project.driver_count && strcmp(project.drivers[c], dll) != 0; c++)
-				;
-			if ((int)c == project.driver_count)
+			if (handle_of(dll) == 0)
 				project.drivers[project.driver_count++] = dll;
 		}
 	return EASY_OK;
@@ -452,8 +464,6 @@ typedef struct {
 } NodeInformation;
 typedef struct { int ext_file_id; uint16_t model; uint8_t called_by, dummy; int tag_file_id; } ConnectPoint;
 
-static int compatibility_version;
-
 EXPORT int NPX_GetNPXInfo(NPXInformation *info)
 {
 	struct stat st;
@@ -466,9 +476,9 @@ EXPORT int NPX_GetNPXInfo(NPXInformation *info)
 	return EASY_OK;
 }
 
+/* The stand-in has one layout of its records, whatever the version. */
 EXPORT int EasySetAPICompatibilityVersion(int version)
 {
-	compatibility_version = version;
 	return EASY_OK;
 }
 
@@ -507,15 +517,6 @@ EXPORT int NPX_GetMachineInfoFromIndex(const char *node_name, unsigned index, in
 	return EASY_OK;
 }
 
-static unsigned handle_of(const char *dll)
-{
-	int i;
-	for (i = 0; i < project.driver_count; i++)
-		if (strcmp(project.drivers[i], dll) == 0)
-			return i + 1;
-	return 0;
-}
-
 /* UTF-16 strings of the CharSet.Unicode calls: device names and addresses are ASCII. */
 static void narrow(char *out, size_t size, const uint16_t *w)
 {
@@ -546,7 +547,7 @@ static int driver_entry(unsigned handle, const char *key, const char *first, cha
 	char path[4096], line[1024], word[NAME_SIZE], arg[NAME_SIZE];
 	int n, found = 0;
 	FILE *f;
-	if (handle == 0 || (int)handle > project.driver_count)
+	if (!valid_handle(handle))
 		return 0;
 	snprintf(path, sizeof path, "%s/drivers/%s.txt", root(), project.drivers[handle - 1]);
 	if ((f = fopen(path, "r")) == NULL)
@@ -659,7 +660,7 @@ EXPORT unsigned PS4_SplitDevAddrW(unsigned handle, ConnectPoint *point, unsigned
 {
 	char text[257];
 	Address a;
-	if (handle == 0 || (int)handle > project.driver_count)
+	if (!valid_handle(handle))
 		return EASY_ERR_NOT_FOUND;
 	narrow(text, sizeof text, device);
 	if (!split(text, &a))
@@ -676,7 +677,7 @@ EXPORT unsigned PS4_MergeDevAddrW(unsigned handle, ConnectPoint *point, unsigned
 {
 	char parts[4][257], text[257 * 4];
 	Address a;
-	if (handle == 0 || (int)handle > project.driver_count)
+	if (!valid_handle(handle))
 		return EASY_ERR_NOT_FOUND;
 	narrow(parts[0], 257, machine);
 	narrow(parts[1], 257, name);
@@ -695,7 +696,7 @@ EXPORT int FairDeviceStringExW(unsigned handle, ConnectPoint *point, unsigned sh
 	Address a;
 	size_t i;
 	narrow(text, sizeof text, device);
-	if (handle == 0 || (int)handle > project.driver_count || !split(text, &a))
+	if (!valid_handle(handle) || !split(text, &a))
 		return 0;
 	for (i = 0; a.name[i]; i++)
 		a.name[i] = toupper((unsigned char)a.name[i]);
