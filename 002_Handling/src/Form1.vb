@@ -32,7 +32,8 @@ Public Class Form1
 	End Sub
 
 	Private Sub Bt_GetStartState_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Bt_GetStartState.Click
-		Dim iState As Integer
+		' -1 matches no state below, so a failed call leaves the box as it was.
+		Dim iState As Integer = -1
 
 		Me.Cursor = Cursors.WaitCursor
 
@@ -42,7 +43,6 @@ Public Class Form1
 				MsgBox("Err(" & Str(ecode).Trim() & "):GetRuntimeStartState()")
 			End If
 
-			' iState starts at 0, so after a failed call the box still shows "Starting".
 			Select Case iState
 				Case 0
 					StartState.Text = "Starting"
@@ -65,7 +65,7 @@ Public Class Form1
 	End Sub
 
 	Private Sub GetScreenState_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BT_GetScreenState.Click
-		Dim nCmbState As Integer
+		Dim nCmbState As Integer = -1
 
 		Me.Cursor = Cursors.WaitCursor
 
@@ -75,8 +75,8 @@ Public Class Form1
 				MsgBox("Err(" & Str(ecode).Trim() & "):GetScreenState()")
 			End If
 
-			' ScreenState has three items, so only 0 to 2 map onto an index. Other values
-			' leave the selection unchanged.
+			' ScreenState has three items, so only 0 to 2 map onto an index. Other values,
+			' and the -1 that a failed call leaves, leave the selection unchanged.
 			Select Case nCmbState
 				Case 0, 1, 2
 					ScreenState.SelectedIndex = nCmbState
