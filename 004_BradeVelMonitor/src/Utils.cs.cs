@@ -20,14 +20,14 @@ namespace BradeVel.Monitor
 
             if (File.Exists(path) == false)
             {
-                throw new System.IO.FileNotFoundException("Monitor.dll is not found. path='{0}'", path);
+                throw new System.IO.FileNotFoundException(string.Format("Monitor.dll is not found. path='{0}'", path), path);
             }
 
             Assembly dll = System.Reflection.Assembly.LoadFrom(path);
 
             if (dll == null)
             {
-                throw new System.ArgumentException("An appointed file is not assembly DLL. path='{0}'", path);
+                throw new System.ArgumentException(string.Format("An appointed file is not assembly DLL. path='{0}'", path));
             }
 
             Type classType = null;
@@ -42,6 +42,11 @@ namespace BradeVel.Monitor
                     classType = item;
                     break;
                 }
+            }
+
+            if (classType == null)
+            {
+                throw new System.NotSupportedException(string.Format("Monitor.dll exports no type implementing IMonitorDll. path='{0}'", path));
             }
 
             object obj = System.Activator.CreateInstance(classType);
