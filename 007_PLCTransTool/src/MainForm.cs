@@ -219,27 +219,29 @@ namespace PLCTransTool
                         dirname = desktop;
                     }
                 }
-                FolderBrowserDialog dlg = new FolderBrowserDialog();
-                dlg.SelectedPath = dirname;
+                using (FolderBrowserDialog dlg = new FolderBrowserDialog())
+                {
+                    dlg.SelectedPath = dirname;
 
-                DialogResult res;
-                try
-                {
-                    res = dlg.ShowDialog();
+                    DialogResult res;
+                    try
+                    {
+                        res = dlg.ShowDialog();
+                    }
+                    catch (InvalidOperationException)
+                    {
+                        // フォルダ指定が正しくないと発生
+                        // その場合はデスクトップを使って再試行
+                        dlg.SelectedPath = desktop;
+                        res = dlg.ShowDialog();
+                    }
+                    if (res != DialogResult.OK)
+                    {
+                        return false;
+                    }
+                    filename = dlg.SelectedPath;
+                    return true;
                 }
-                catch (InvalidOperationException)
-                {
-                    // フォルダ指定が正しくないと発生
-                    // その場合はデスクトップを使って再試行
-                    dlg.SelectedPath = desktop;
-                    res = dlg.ShowDialog();
-                }
-                if (res != DialogResult.OK)
-                {
-                    return false;
-                }
-                filename = dlg.SelectedPath;
-                return true;
             }
 
             // ファイルダイアログ表示
@@ -270,31 +272,34 @@ namespace PLCTransTool
             {
                 diaog = new SaveFileDialog();
             }
-            diaog.FileName = filename;
-            diaog.InitialDirectory = dir;
-            // exts has at least one entry here because the empty case returned above.
-            diaog.DefaultExt = exts[0];
-            diaog.Filter = this.CreateFilter(exts);
+            using (diaog)
+            {
+                diaog.FileName = filename;
+                diaog.InitialDirectory = dir;
+                // exts has at least one entry here because the empty case returned above.
+                diaog.DefaultExt = exts[0];
+                diaog.Filter = this.CreateFilter(exts);
 
-            DialogResult result;
-            try
-            {
-                result = diaog.ShowDialog();
+                DialogResult result;
+                try
+                {
+                    result = diaog.ShowDialog();
+                }
+                catch (InvalidOperationException)
+                {
+                    // ディレクトリ指定が正しくないと発生
+                    // その場合はデスクトップと空のファイル名で再試行
+                    diaog.InitialDirectory = desktop;
+                    diaog.FileName = string.Empty;
+                    result = diaog.ShowDialog();
+                }
+                if (result != DialogResult.OK)
+                {
+                    return false;
+                }
+                filename = diaog.FileName;
+                return true;
             }
-            catch (InvalidOperationException)
-            {
-                // ディレクトリ指定が正しくないと発生
-                // その場合はデスクトップと空のファイル名で再試行
-                diaog.InitialDirectory = desktop;
-                diaog.FileName = string.Empty;
-                result = diaog.ShowDialog();
-            }
-            if (result != DialogResult.OK)
-            {
-                return false;
-            }
-            filename = diaog.FileName;
-            return true;
         }
 
         // Path.GetDirectoryNameは不正な文字などで例外を投げるので
@@ -568,7 +573,7 @@ namespace PLCTransTool
             string[] dest_exts = this.CurrentModel.GetDestExtentions(this.CurrentMode);
             // A destination file may not exist yet, so only its parent folder is required to
             // exist.
-            string destFolder = dest_exts.Length == 0 ? dest : Path.GetDirectoryName(dest);
+            string destFolder = dest_exts.Length == 0 ? dest : this.GetDirectoryName(dest);
             if (!Directory.Exists(destFolder))
             {
                 this.ShowWarningMessage(string.Format(
