@@ -23,6 +23,7 @@ Public Class Form1
         If errorCode <> 0 Then
             'can't init device.
             ProEasy.EasyLoadErrorMessageEx(errorCode, errorMessage)
+            MsgBox(errorMessage)
         End If
 
     End Sub
