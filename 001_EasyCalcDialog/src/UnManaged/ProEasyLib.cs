@@ -215,7 +215,7 @@ namespace EasyCalcDialog.UnManaged
 				// The match is exact and case-sensitive; the first node with that name wins.
 				if ( (NodeName == node_info_list[i].m_staNodeName) )
 				{
-					node_info = (NPX_NodeInformation)node_info_list[i] ;
+					node_info = node_info_list[i] ;
 					return 0 ;
 				}
 			}
@@ -420,7 +420,7 @@ namespace EasyCalcDialog.UnManaged
 			ExtFileImage result = (ExtFileImage)Marshal.PtrToStructure(pExtFileImage, typeof(ExtFileImage));
 			// pExtFileImageのヘッダ(GAOS_CfgHeader)をcheck
 			// cfgdataとaucRsv(32バイト)を省く
-			uint LoopCount = ((uint)result.m_CfgHeader.ul_FileSize) - 32;	// 拡張情報ヘッダ32bytesを省く
+			uint LoopCount = result.m_CfgHeader.ul_FileSize - 32;	// 拡張情報ヘッダ32bytesを省く
 			btExtFileImage = new byte[LoopCount];
 			Marshal.Copy( IntPtr.Add( pExtFileImage, 32 ), btExtFileImage, 0, (int)LoopCount );
 			return 0 ;
@@ -443,7 +443,7 @@ namespace EasyCalcDialog.UnManaged
 			ExtFileImage result = (ExtFileImage)Marshal.PtrToStructure(pExtFileImage, typeof(ExtFileImage));
 			// pExtFileImageのヘッダ(GAOS_CfgHeader)をcheck
 			// cfgdataとaucRsv(32バイト)を省く
-			uint LoopCount = ((uint)result.m_CfgHeader.ul_FileSize) - 32;
+			uint LoopCount = result.m_CfgHeader.ul_FileSize - 32;
 			btExtFileImage = new byte[LoopCount];
 			Marshal.Copy( IntPtr.Add( pExtFileImage, 32 ), btExtFileImage, 0, (int)LoopCount );
 			return ret ;
