@@ -17,9 +17,8 @@ Public Class Form1
 		'
 		' Initialize Runtime API
 		'
-		Dim result As Integer
 		' Dispose calls CleanupRuntimeAPI to pair with this call.
-		result = InitRuntimeAPI()
+		InitRuntimeAPI()
 		'
 		' Create Runtime API handle
 		'
@@ -202,17 +201,17 @@ Public Class Form1
 		Me.Cursor = Cursors.WaitCursor
 
 		Try
-			' Each capacity is a field length plus one, which leaves room for a terminator.
-			Dim strProjectName As New StringBuilder(256 + 1)
-			Dim strComment As New StringBuilder(61 + 1)
-			Dim strDate As New StringBuilder(17 + 1)
-			Dim strLastupDate As New StringBuilder(17 + 1)
-			Dim strHmiVerifyDate As New StringBuilder(17 + 1)
-			Dim strHmiVericator As New StringBuilder(31 + 1)
-			Dim _detailed As New StringBuilder(31 + 1)
-			Dim strPerson As New StringBuilder(30 + 1)
+			' Each capacity is the field's PROJECTINFO_SIZE: its length plus one for a terminator.
+			Dim strProjectName As New StringBuilder(PROJECTINFO_SIZE.e_FileName)
+			Dim strComment As New StringBuilder(PROJECTINFO_SIZE.e_Comment)
+			Dim strDate As New StringBuilder(PROJECTINFO_SIZE.e_FastTime)
+			Dim strLastupDate As New StringBuilder(PROJECTINFO_SIZE.e_LastTime)
+			Dim strDownloadDate As New StringBuilder(PROJECTINFO_SIZE.e_IDownload)
+			Dim strHmiVersion As New StringBuilder(PROJECTINFO_SIZE.e_HMIEditorVersion)
+			Dim strControlVersion As New StringBuilder(PROJECTINFO_SIZE.e_ControlEditorVersion)
+			Dim strPerson As New StringBuilder(PROJECTINFO_SIZE.e_MakingPerson)
 			Dim nError As Integer
-			nError = GetProjctInformation(ghWinGP, strProjectName, strComment, strDate, strLastupDate, strHmiVerifyDate, strHmiVericator, _detailed, strPerson)
+			nError = GetProjctInformation(ghWinGP, strProjectName, strComment, strDate, strLastupDate, strDownloadDate, strHmiVersion, strControlVersion, strPerson)
 			If nError <> 0 Then
 				MsgBox("Err(" & Str(nError).Trim() & "):GetProjctInformation()")
 			End If
@@ -220,7 +219,7 @@ Public Class Form1
 			Prj_Comment.Text = strComment.ToString
 			Prj_Date.Text = strDate.ToString
 			Prj_LastDate.Text = strLastupDate.ToString
-			Prj_HMI.Text = strHmiVericator.ToString
+			Prj_HMI.Text = strHmiVersion.ToString
 			Prj_Person.Text = strPerson.ToString
 		Catch exp As Exception
 			MsgBox(exp.Message)

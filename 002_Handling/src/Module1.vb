@@ -30,7 +30,7 @@ Module Module1
         e_FileName = 257
         e_Comment = 62
         e_FastTime = 18
-        e_LastTiem = 18
+        e_LastTime = 18
         e_IDownload = 18
         e_HMIEditorVersion = 32
         e_ControlEditorVersion = 32
