@@ -195,7 +195,7 @@ Public Class Form1
         End Try
     End Sub
 
-    Private Sub Write16_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Write16.Click
+    Private Sub Write16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Write16.Click
         Dim bufferLength As Short = 1       'write 1 word
         Dim buffer() As Short
         Dim errorCode As Integer
