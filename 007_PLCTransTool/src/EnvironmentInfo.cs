@@ -9,7 +9,7 @@ namespace PLCTransTool
     /// <remarks>作成時に、SaveToReg が現在のユーザのレジストリに保存した値を読み込みます</remarks>
     public class EnvironmentInfo
     {
-        public const string LANGUAGE_jA = "ja";
+        public const string LANGUAGE_JA = "ja";
         public const string LANGUAGE_EN = "en";
 
         private const string REGISTRY_KEY = @"Software\PLCTransTool";
@@ -25,7 +25,7 @@ namespace PLCTransTool
             {
                 // 保存されていなければ、UIの言語が日本語なら日本語、それ以外は英語
                 string uiLanguage = CultureInfo.CurrentUICulture.TwoLetterISOLanguageName;
-                this.Language = Read(key, "Language", uiLanguage == LANGUAGE_jA ? LANGUAGE_jA : LANGUAGE_EN);
+                this.Language = Read(key, "Language", uiLanguage == LANGUAGE_JA ? LANGUAGE_JA : LANGUAGE_EN);
                 this.Mode = (ProcessMode)Read(key, "Mode", (int)ProcessMode.ExecFile);
                 this.MakerIndex = Read(key, "MakerIndex", 0);
                 this.ModelIndex = Read(key, "ModelIndex", 0);

@@ -54,11 +54,11 @@ namespace PLCTransTool
             // 環境設定
             EnvironmentInfo env = this.GetEnvironment();
             // A language other than "en" or "ja" leaves both menu items unchecked.
-            if (env.Language == "en")
+            if (env.Language == EnvironmentInfo.LANGUAGE_EN)
             {
                 this.optionLanguageMenuItem_0.Checked = true;
             }
-            else if (env.Language == "ja")
+            else if (env.Language == EnvironmentInfo.LANGUAGE_JA)
             {
                 this.optionLanguageMenuItem_1.Checked = true;
             }
@@ -150,7 +150,7 @@ namespace PLCTransTool
             }
             // Application.Exit closes with ApplicationExitCall, so the language restart skips the
             // confirmation but still saves the settings, including the new language.
-            this.UpdateEnviroment();
+            this.UpdateEnvironment();
             Program.SaveEnvironment();
         }
 
@@ -263,41 +263,41 @@ namespace PLCTransTool
                 }
             }
 
-            FileDialog diaog;
+            FileDialog dialog;
             if (isOpen)
             {
-                diaog = new OpenFileDialog();
+                dialog = new OpenFileDialog();
             }
             else
             {
-                diaog = new SaveFileDialog();
+                dialog = new SaveFileDialog();
             }
-            using (diaog)
+            using (dialog)
             {
-                diaog.FileName = filename;
-                diaog.InitialDirectory = dir;
+                dialog.FileName = filename;
+                dialog.InitialDirectory = dir;
                 // exts has at least one entry here because the empty case returned above.
-                diaog.DefaultExt = exts[0];
-                diaog.Filter = this.CreateFilter(exts);
+                dialog.DefaultExt = exts[0];
+                dialog.Filter = this.CreateFilter(exts);
 
                 DialogResult result;
                 try
                 {
-                    result = diaog.ShowDialog();
+                    result = dialog.ShowDialog();
                 }
                 catch (InvalidOperationException)
                 {
                     // ディレクトリ指定が正しくないと発生
                     // その場合はデスクトップと空のファイル名で再試行
-                    diaog.InitialDirectory = desktop;
-                    diaog.FileName = string.Empty;
-                    result = diaog.ShowDialog();
+                    dialog.InitialDirectory = desktop;
+                    dialog.FileName = string.Empty;
+                    result = dialog.ShowDialog();
                 }
                 if (result != DialogResult.OK)
                 {
                     return false;
                 }
-                filename = diaog.FileName;
+                filename = dialog.FileName;
                 return true;
             }
         }
@@ -398,7 +398,7 @@ namespace PLCTransTool
             }
             // The other language item is not unchecked because the process restarts right after.
             this.optionLanguageMenuItem_0.Checked = true;
-            this.ChangeLanguageAndReboot("en");
+            this.ChangeLanguageAndReboot(EnvironmentInfo.LANGUAGE_EN);
         }
 
         private void optionLanguageMenuItem_1_Click(object sender, EventArgs e)
@@ -413,7 +413,7 @@ namespace PLCTransTool
                 return;
             }
             this.optionLanguageMenuItem_1.Checked = true;
-            this.ChangeLanguageAndReboot("ja");
+            this.ChangeLanguageAndReboot(EnvironmentInfo.LANGUAGE_JA);
         }
 
         private void helpAboutMenuItem_Click(object sender, EventArgs e)
@@ -660,7 +660,7 @@ namespace PLCTransTool
         /// The language is not written here. ChangeLanguageAndReboot sets it directly on the
         /// environment.
         /// </summary>
-        private void UpdateEnviroment()
+        private void UpdateEnvironment()
         {
             EnvironmentInfo env = this.GetEnvironment();
             env.Mode = this.CurrentMode;

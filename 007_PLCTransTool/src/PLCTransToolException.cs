@@ -4,9 +4,9 @@ namespace PLCTransTool
 {
     public class PLCTransToolException : Exception
     {
-        public PLCTransToolException(string messsage)
+        public PLCTransToolException(string message)
             :
-            base(messsage)
+            base(message)
         {
 
         }
@@ -14,9 +14,9 @@ namespace PLCTransTool
         /// <summary>
         /// Keeps the causing error reachable through InnerException.
         /// </summary>
-        public PLCTransToolException(string messsage, Exception innnerException)
+        public PLCTransToolException(string message, Exception innerException)
             :
-            base(messsage, innnerException)
+            base(message, innerException)
         {
 
         }

@@ -19,7 +19,7 @@ namespace PLCTransTool
         static void Main(string[] args)
         {
             // 言語変更のために再起動する場合
-            if (0 < args.Length && (args[0] == EnvironmentInfo.LANGUAGE_jA || args[0] == EnvironmentInfo.LANGUAGE_EN))
+            if (0 < args.Length && (args[0] == EnvironmentInfo.LANGUAGE_JA || args[0] == EnvironmentInfo.LANGUAGE_EN))
             {
                 environment.Language = args[0];
             }

@@ -67,7 +67,7 @@ public class PLCTransToolTests : IDisposable
     public void EnvironmentIsSavedToTheRegistryAndLanguageSetsTheResources()
     {
         EnvironmentInfo env = new EnvironmentInfo();
-        env.Language = EnvironmentInfo.LANGUAGE_jA;
+        env.Language = EnvironmentInfo.LANGUAGE_JA;
         Assert.Equal("処理に成功しました", Resources.MSG_ProcessCompleted);
         env.Mode = ProcessMode.ExecFile;
         env.MakerIndex = 1;
@@ -79,7 +79,7 @@ public class PLCTransToolTests : IDisposable
         env.Language = EnvironmentInfo.LANGUAGE_EN;
         Assert.Equal("The process completed.", Resources.MSG_ProcessCompleted);
         EnvironmentInfo loaded = new EnvironmentInfo();
-        Assert.Equal(EnvironmentInfo.LANGUAGE_jA, loaded.Language);
+        Assert.Equal(EnvironmentInfo.LANGUAGE_JA, loaded.Language);
         Assert.Equal("ja", Thread.CurrentThread.CurrentUICulture.Name);
         Assert.Equal(ProcessMode.ExecFile, loaded.Mode);
         Assert.Equal(1, loaded.MakerIndex);

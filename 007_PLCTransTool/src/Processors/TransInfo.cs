@@ -18,7 +18,7 @@ namespace PLCTransTool.Processors
 		/// Any failure, including a missing resource or setting node or an unknown type, is
 		/// rethrown wrapped in PLCTransToolException, and Makers then keeps its previous value.
 		/// </summary>
-		public void LoadFromXml(string filename, string languge) {
+		public void LoadFromXml(string filename, string language) {
 			try {
 				XmlReaderSettings settings = new XmlReaderSettings();
 				settings.DtdProcessing = DtdProcessing.Parse;
@@ -30,7 +30,7 @@ namespace PLCTransTool.Processors
 				XPathNavigator nav = doc.CreateNavigator();
 
 				// 言語リソースの取り込み
-				XPathNodeIterator iter = nav.Select( "/trans/resource/" + languge );
+				XPathNodeIterator iter = nav.Select( "/trans/resource/" + language );
 				Hashtable hash = new Hashtable();
 				if ( !iter.MoveNext() ) {
 					throw new Exception( "resource node not found." );
